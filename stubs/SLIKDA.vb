@@ -98,8 +98,8 @@ Namespace NDI.SLIKDA.Interop
         Private ReadOnly m_Server As SLIKServer
         Private m_Value As Object
         Public ReadOnly Name As String
-        Public Quality As Short = OPCQUALITY.OPC_QUALITY_GOOD
-        Public Timestamp As Date
+        Private m_nQuality As Short = OPCQUALITY.OPC_QUALITY_GOOD
+        Private m_Timestamp As Date
 
         Friend Sub New(ByVal Server As SLIKServer, ByVal sName As String, ByVal nAccessPermissions As Integer, ByVal InitialValue As Object, ByVal nQuality As Short, ByVal dtTimestamp As Date)
             m_Server = Server
@@ -149,18 +149,18 @@ Namespace NDI.SLIKDA.Interop
         ''' A change of value or quality notifies the clients that hold the tag.
         ''' </summary>
         Public Sub SetVQT(Optional ByVal Value As Object = Nothing, Optional ByVal Quality As Short = DefaultValues.SetVQT_Quality, Optional ByVal Timestamp As Date = DefaultValues.SetVQT_Timestamp) Implements ISLIKTag.SetVQT
-            Dim oldValue As Object = m_Value, nOldQuality As Short = Me.Quality
+            Dim oldValue As Object = m_Value, nOldQuality As Short = m_nQuality
             If Value IsNot Nothing Then m_Value = Convert(Value)
-            If Quality <> DefaultValues.SetVQT_Quality Then Me.Quality = Quality
-            Me.Timestamp = If(Timestamp = DefaultValues.SetVQT_Timestamp, Now, Timestamp)
-            If Not Equals(oldValue, m_Value) OrElse nOldQuality <> Me.Quality Then m_Server.Changed(Me)
+            If Quality <> DefaultValues.SetVQT_Quality Then m_nQuality = Quality
+            m_Timestamp = If(Timestamp = DefaultValues.SetVQT_Timestamp, Now, Timestamp)
+            If Not Equals(oldValue, m_Value) OrElse nOldQuality <> m_nQuality Then m_Server.Changed(Me)
         End Sub
 
         ''' <summary>
         ''' The tag as a client is sent it: name, quality, timestamp and value.
         ''' </summary>
         Public Overrides Function ToString() As String
-            Return Name & " " & Quality & " " & Timestamp.ToString("yyyy-MM-ddTHH:mm:ss") & " " & CStr(m_Value)
+            Return Name & " " & m_nQuality & " " & m_Timestamp.ToString("yyyy-MM-ddTHH:mm:ss") & " " & CStr(m_Value)
         End Function
     End Class
 

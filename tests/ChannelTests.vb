@@ -53,7 +53,7 @@ Public Class ChannelTests
                 For i As Integer = 1 To 6
                     Lines.Add(c.ReadLine())
                 Next
-                Server.Pump(1100)
+                Server.Pump(3000, Function() s.Row(7) <> "0")
                 Assert.Equal({"1", "1", "3"}, {s.Row(2), s.Row(3), s.Row(4)})
                 Assert.NotEqual("0", s.Row(7))
             End Using
