@@ -6,7 +6,7 @@ Public Class ChannelTests
     <Fact>
     Public Sub BrowseListsEveryTagInOrder()
         Using s As New Server, c As New Client
-            Dim Names As IEnumerable(Of String) = s.Form.SlikServer1.SLIKTags.Cast(Of SLIKTag)().Select(Function(t) t.Name)
+            Dim Names As IEnumerable(Of String) = s.Tags().Select(Function(t) t.Name)
             Assert.Equal("OK " & String.Join(" ", Names), c.Ask("BROWSE"))
             Assert.Equal(180, Names.Count())
         End Using
@@ -59,7 +59,7 @@ Public Class ChannelTests
             End Using
             Assert.Equal({"False", "5", "True", "9"}, Lines.Where(Function(l) Not l.Contains("BSTR")).Select(Function(l) l.Split(" "c).Last()))
             Assert.All(Lines.Where(Function(l) l.Contains("BSTR")), Sub(l) Assert.Matches("^CHANGE src\.BSTR\.tag01 192 \S+ Current time is ", l))
-            Dim I2 As SLIKTag = s.Form.SlikServer1.SLIKTags.Cast(Of SLIKTag)().First(Function(t) t.Name = "src.I2.tag01")
+            Dim I2 As SLIKTag = s.Tags().First(Function(t) t.Name = "src.I2.tag01")
             Dim Value As Object = I2.Value
             Server.Pump(1200)
             Assert.Equal(Value, I2.Value)

@@ -56,6 +56,13 @@ Friend Class Server
         Return Form.lvStats.Items(n - 1).SubItems(1).Text
     End Function
 
+    ''' <summary>
+    ''' The server's tags in the order added.
+    ''' </summary>
+    Public Function Tags() As List(Of SLIKTag)
+        Return Form.SlikServer1.SLIKTags.Cast(Of SLIKTag)().ToList()
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         If Not Form.IsDisposed Then Form.mnuFileForceExit.PerformClick()
     End Sub

@@ -10,7 +10,7 @@ Public Class WindowTests
         Using s As New Server
             Assert.Equal(New Drawing.Rectangle(0, 0, 400, 300), s.Form.Bounds)
             Assert.Equal(0, s.Form.tabMain.SelectedIndex)
-            Dim Tags As List(Of SLIKTag) = s.Form.SlikServer1.SLIKTags.Cast(Of SLIKTag)().ToList()
+            Dim Tags As List(Of SLIKTag) = s.Tags()
             Assert.Equal(180, Tags.Count)
             Assert.All(Tags, Sub(t) Assert.Equal(If(t.Name.StartsWith("src."), 1, 3), t.AccessPermissions))
             Assert.Equal(Enumerable.Repeat(20, 9), Tags.GroupBy(Function(t) t.DataType).Select(Function(g) g.Count()))
