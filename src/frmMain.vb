@@ -51,7 +51,8 @@ Friend Class frmMain
 		Try
 			Dim fMain As New frmMain
 			System.Windows.Forms.Application.Run(fMain) 'starts the form
-		Catch
+		Catch ex As Exception
+			MsgBox(ex.Message, MsgBoxStyle.Critical)
 		End Try
 	End Sub
 	
@@ -294,8 +295,8 @@ InitializeErrHdlr:
             Exit Sub
         End If
 
-        nLeft = Me.Left
-        nHgt = Me.Top
+        nLeft = Me.ClientRectangle.Left
+        nHgt = Me.ClientRectangle.Top
 
 
         tabMain.Left = CInt(VB6.TwipsToPixelsX(nLeft))

@@ -15,8 +15,8 @@ Friend Module mdlSimulate
             If Tag.Active And (Tag.AccessPermissions = OPCACCESSRIGHTS.OPC_READABLE) Then
                 nQuality = OPCQUALITY.OPC_QUALITY_GOOD
                 SimulateDataChange(Tag, nQuality)
-            Else
-                ' No value is passed, so only the quality is refreshed.
+            ElseIf Tag.AccessPermissions = OPCACCESSRIGHTS.OPC_READABLE Then
+                ' No value is passed, so only the quality is refreshed; target tags keep what clients wrote.
                 Tag.SetVQT( , OPCQUALITY.OPC_QUALITY_GOOD)
             End If
         Next
