@@ -38,7 +38,6 @@ Public Class ChannelTests
     <Fact>
     Public Sub WriteVQTSetsQualityAndTimestamp()
         Using s As New Server, c As New Client
-            s.Form.tmrTagUpdate.Enabled = False
             Assert.Equal("OK trg.R4.tag01", c.Ask("WRITEVQT trg.R4.tag01 64 2020-01-02T03:04:05 7.5"))
             Assert.Equal("OK trg.R4.tag01 64 2020-01-02T03:04:05 7.5", c.Ask("READ trg.R4.tag01"))
         End Using
