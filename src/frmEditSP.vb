@@ -47,7 +47,6 @@ Friend Class frmEditSP
 		' Both bounds are inclusive: 100 and 60000 are accepted.
 		If intSP >= 100 And intSP <= 60000 Then
 			m_nStatSamplePeriod = intSP
-			'UPGRADE_ISSUE: Unload wurde nicht aktualisiert. Klicken Sie hier, um weitere Informationen zu erhalten: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="vbup1065"'
 			Me.Close()
 		Else
 			MsgBox("Enter a value between " & 100 & " and " & 60000 & ".", MsgBoxStyle.OkOnly, "Value out of range")
