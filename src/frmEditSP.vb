@@ -45,11 +45,11 @@ Friend Class frmEditSP
 			intSP = 0
 		End Try
 		' Both bounds are inclusive: 100 and 60000 are accepted.
-		If intSP >= 100 And intSP <= 60000 Then
+		If intSP >= c_nMinStatSamplePeriod And intSP <= c_nMaxStatSamplePeriod Then
 			m_nStatSamplePeriod = intSP
 			Me.Close()
 		Else
-			MsgBox("Enter a value between " & 100 & " and " & 60000 & ".", MsgBoxStyle.OkOnly, "Value out of range")
+			MsgBox("Enter a value between " & c_nMinStatSamplePeriod & " and " & c_nMaxStatSamplePeriod & ".", MsgBoxStyle.OkOnly, "Value out of range")
 		End If
 	End Sub
 	

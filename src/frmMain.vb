@@ -91,15 +91,15 @@ Friend Class frmMain
 	End Sub
 	
 	Private Sub InitializeStatsView()
-		' The keys 1 to 8 and this order must match the indexes UpdateStatsView writes to.
-		lvStats.ListItems.Add(CShort(1), , "Sample Period (ms)")
-		lvStats.ListItems.Add(CShort(2), , "Number of Clients")
-		lvStats.ListItems.Add(CShort(3), , "Number of Groups")
-		lvStats.ListItems.Add(CShort(4), , "Number of Items")
-		lvStats.ListItems.Add(CShort(5), , "Number of Reads (last sample period)")
-		lvStats.ListItems.Add(CShort(6), , "Number of Writes (last sample period)")
-		lvStats.ListItems.Add(CShort(7), , "Number of Change Notifications (last sample period)")
-		lvStats.ListItems.Add(CShort(8), , "Number of Users Logged On")
+		' The keys and this order must match the indexes UpdateStatsView writes to.
+		lvStats.ListItems.Add(c_nStatSamplePeriod, , "Sample Period (ms)")
+		lvStats.ListItems.Add(c_nStatClients, , "Number of Clients")
+		lvStats.ListItems.Add(c_nStatGroups, , "Number of Groups")
+		lvStats.ListItems.Add(c_nStatItems, , "Number of Items")
+		lvStats.ListItems.Add(c_nStatReads, , "Number of Reads (last sample period)")
+		lvStats.ListItems.Add(c_nStatWrites, , "Number of Writes (last sample period)")
+		lvStats.ListItems.Add(c_nStatChanges, , "Number of Change Notifications (last sample period)")
+		lvStats.ListItems.Add(c_nStatLogons, , "Number of Users Logged On")
 		
 		' Runs once here so the rows show values before the first tmrMain tick.
 		UpdateStatsView()
@@ -116,14 +116,14 @@ Friend Class frmMain
 
         statsView = SlikServer1.SLIKStatistics
 
-        lvStats.ListItems(CShort(1)).SubItems(1) = CStr(statsView.Item(NDI.SLIKDA.Interop.StatsIndexEnum.STATS_SAMPLE_PERIOD))
-        lvStats.ListItems(CShort(2)).SubItems(1) = CStr(statsView.Item(NDI.SLIKDA.Interop.StatsIndexEnum.STATS_TOTAL_CLIENTS))
-        lvStats.ListItems(CShort(3)).SubItems(1) = CStr(statsView.Item(NDI.SLIKDA.Interop.StatsIndexEnum.STATS_TOTAL_GROUPS))
-        lvStats.ListItems(CShort(4)).SubItems(1) = CStr(statsView.Item(NDI.SLIKDA.Interop.StatsIndexEnum.STATS_TOTAL_ITEMS))
-        lvStats.ListItems(CShort(5)).SubItems(1) = CStr(statsView.Item(NDI.SLIKDA.Interop.StatsIndexEnum.STATS_READ_COUNT))
-        lvStats.ListItems(CShort(6)).SubItems(1) = CStr(statsView.Item(NDI.SLIKDA.Interop.StatsIndexEnum.STATS_WRITE_COUNT))
-        lvStats.ListItems(CShort(7)).SubItems(1) = CStr(statsView.Item(NDI.SLIKDA.Interop.StatsIndexEnum.STATS_NOTIFICATIONS))
-        lvStats.ListItems(CShort(8)).SubItems(1) = CStr(statsView.Item(NDI.SLIKDA.Interop.StatsIndexEnum.STATS_LOGONS))
+        lvStats.ListItems(c_nStatSamplePeriod).SubItems(1) = CStr(statsView.Item(NDI.SLIKDA.Interop.StatsIndexEnum.STATS_SAMPLE_PERIOD))
+        lvStats.ListItems(c_nStatClients).SubItems(1) = CStr(statsView.Item(NDI.SLIKDA.Interop.StatsIndexEnum.STATS_TOTAL_CLIENTS))
+        lvStats.ListItems(c_nStatGroups).SubItems(1) = CStr(statsView.Item(NDI.SLIKDA.Interop.StatsIndexEnum.STATS_TOTAL_GROUPS))
+        lvStats.ListItems(c_nStatItems).SubItems(1) = CStr(statsView.Item(NDI.SLIKDA.Interop.StatsIndexEnum.STATS_TOTAL_ITEMS))
+        lvStats.ListItems(c_nStatReads).SubItems(1) = CStr(statsView.Item(NDI.SLIKDA.Interop.StatsIndexEnum.STATS_READ_COUNT))
+        lvStats.ListItems(c_nStatWrites).SubItems(1) = CStr(statsView.Item(NDI.SLIKDA.Interop.StatsIndexEnum.STATS_WRITE_COUNT))
+        lvStats.ListItems(c_nStatChanges).SubItems(1) = CStr(statsView.Item(NDI.SLIKDA.Interop.StatsIndexEnum.STATS_NOTIFICATIONS))
+        lvStats.ListItems(c_nStatLogons).SubItems(1) = CStr(statsView.Item(NDI.SLIKDA.Interop.StatsIndexEnum.STATS_LOGONS))
 			
         Exit Sub
 
