@@ -108,22 +108,22 @@ Friend Class frmMain
 	
 	Private Sub UpdateStatsView()
 
-        Dim statsView As NDI.SLIKDA.Interop.ISLIKStatistics
+        Dim Stats As NDI.SLIKDA.Interop.ISLIKStatistics
 
         ' Any failure reports once and leaves that row and the rows below it showing their
         ' previous values.
         On Error GoTo UpdateStatsErrHdlr
 
-        statsView = SlikServer1.SLIKStatistics
+        Stats = SlikServer1.SLIKStatistics
 
-        lvStats.ListItems(c_nStatSamplePeriod).SubItems(1) = CStr(statsView.Item(NDI.SLIKDA.Interop.StatsIndexEnum.STATS_SAMPLE_PERIOD))
-        lvStats.ListItems(c_nStatClients).SubItems(1) = CStr(statsView.Item(NDI.SLIKDA.Interop.StatsIndexEnum.STATS_TOTAL_CLIENTS))
-        lvStats.ListItems(c_nStatGroups).SubItems(1) = CStr(statsView.Item(NDI.SLIKDA.Interop.StatsIndexEnum.STATS_TOTAL_GROUPS))
-        lvStats.ListItems(c_nStatItems).SubItems(1) = CStr(statsView.Item(NDI.SLIKDA.Interop.StatsIndexEnum.STATS_TOTAL_ITEMS))
-        lvStats.ListItems(c_nStatReads).SubItems(1) = CStr(statsView.Item(NDI.SLIKDA.Interop.StatsIndexEnum.STATS_READ_COUNT))
-        lvStats.ListItems(c_nStatWrites).SubItems(1) = CStr(statsView.Item(NDI.SLIKDA.Interop.StatsIndexEnum.STATS_WRITE_COUNT))
-        lvStats.ListItems(c_nStatChanges).SubItems(1) = CStr(statsView.Item(NDI.SLIKDA.Interop.StatsIndexEnum.STATS_NOTIFICATIONS))
-        lvStats.ListItems(c_nStatLogons).SubItems(1) = CStr(statsView.Item(NDI.SLIKDA.Interop.StatsIndexEnum.STATS_LOGONS))
+        lvStats.ListItems(c_nStatSamplePeriod).SubItems(1) = CStr(Stats.Item(NDI.SLIKDA.Interop.StatsIndexEnum.STATS_SAMPLE_PERIOD))
+        lvStats.ListItems(c_nStatClients).SubItems(1) = CStr(Stats.Item(NDI.SLIKDA.Interop.StatsIndexEnum.STATS_TOTAL_CLIENTS))
+        lvStats.ListItems(c_nStatGroups).SubItems(1) = CStr(Stats.Item(NDI.SLIKDA.Interop.StatsIndexEnum.STATS_TOTAL_GROUPS))
+        lvStats.ListItems(c_nStatItems).SubItems(1) = CStr(Stats.Item(NDI.SLIKDA.Interop.StatsIndexEnum.STATS_TOTAL_ITEMS))
+        lvStats.ListItems(c_nStatReads).SubItems(1) = CStr(Stats.Item(NDI.SLIKDA.Interop.StatsIndexEnum.STATS_READ_COUNT))
+        lvStats.ListItems(c_nStatWrites).SubItems(1) = CStr(Stats.Item(NDI.SLIKDA.Interop.StatsIndexEnum.STATS_WRITE_COUNT))
+        lvStats.ListItems(c_nStatChanges).SubItems(1) = CStr(Stats.Item(NDI.SLIKDA.Interop.StatsIndexEnum.STATS_NOTIFICATIONS))
+        lvStats.ListItems(c_nStatLogons).SubItems(1) = CStr(Stats.Item(NDI.SLIKDA.Interop.StatsIndexEnum.STATS_LOGONS))
 			
         Exit Sub
 
@@ -234,13 +234,13 @@ UpdateStatsErrHdlr:
         InitializeStatsView()
         tmrMain.Enabled = True
 			
-		Dim smTrace As NDI.SLIKDA.Interop.TraceLevelEnum = CType(CShort(GetSetting(m_sAppName, "Settings", "TraceLevel", CStr(NDI.SLIKDA.Interop.TraceLevelEnum.TRACE_NONE))), NDI.SLIKDA.Interop.TraceLevelEnum)
+		Dim nTraceLevel As NDI.SLIKDA.Interop.TraceLevelEnum = CType(CShort(GetSetting(m_sAppName, "Settings", "TraceLevel", CStr(NDI.SLIKDA.Interop.TraceLevelEnum.TRACE_NONE))), NDI.SLIKDA.Interop.TraceLevelEnum)
 	
 		' Startup uses DEST_FILE_AND_EVENTS while the Trace menu items switch to DEST_SLIK_ONLY,
 		' so the destination changes after the first menu choice.
-		SlikServer1.SetTraceInfo(smTrace, NDI.SLIKDA.Interop.TraceDestEnum.DEST_FILE_AND_EVENTS, "", 10000000)
+		SlikServer1.SetTraceInfo(nTraceLevel, NDI.SLIKDA.Interop.TraceDestEnum.DEST_FILE_AND_EVENTS, "", 10000000)
 		
-		UpdateTraceOptions(smTrace)
+		UpdateTraceOptions(nTraceLevel)
 			
 		LogDebugMessage("Server initialization completed.")
 		
@@ -256,11 +256,11 @@ InitializeErrHdlr:
 	
 	Private Sub frmMain_Closing(ByVal eventSender As System.Object, ByVal eventArgs As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim Cancel As Short = CShort(eventArgs.Cancel)
-        Dim bIgnoreErr As Boolean
-        bIgnoreErr = SlikServer1.InUse
+        Dim bInUse As Boolean
+        bInUse = SlikServer1.InUse
 
 		' Closing is refused while clients are connected unless a forced exit was requested.
-		If bIgnoreErr And Not (m_bForceExit) Then
+		If bInUse And Not (m_bForceExit) Then
 			Cancel = 1
 			ReportEvent("The server is unable to shutdown at this time. " & "There are still clients connected. If required, " & "use the 'Force Server Exit' option.", Me.Text)
 		End If
@@ -283,10 +283,9 @@ InitializeErrHdlr:
 	
 	Private Sub frmMain_Resize(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Resize
 
-        Dim nStatusFlags As Short
         Dim nTabHeight As Short
         Dim nWhitespace As Short
-        Dim nHgt As Integer
+        Dim nTop As Integer
         Dim nLeft As Integer
 
 
@@ -296,7 +295,7 @@ InitializeErrHdlr:
         End If
 
         nLeft = Me.ClientRectangle.Left
-        nHgt = Me.ClientRectangle.Top
+        nTop = Me.ClientRectangle.Top
 
 
         tabMain.Left = CInt(VB6.TwipsToPixelsX(nLeft))
@@ -317,7 +316,7 @@ InitializeErrHdlr:
 		
 		If nWhitespace > 0 Then
 			
-			tabMain.Top = CInt(VB6.TwipsToPixelsY(nHgt))
+			tabMain.Top = CInt(VB6.TwipsToPixelsY(nTop))
 			tabMain.Height = CInt(VB6.TwipsToPixelsY(nWhitespace))
 			
 			fraDescription.Top = CInt(VB6.TwipsToPixelsY(nWhitespace))
@@ -331,7 +330,7 @@ InitializeErrHdlr:
 			End If
 		Else
 			tabMain.Height = 0
-			fraDescription.Top = CInt(VB6.TwipsToPixelsY(nHgt))
+			fraDescription.Top = CInt(VB6.TwipsToPixelsY(nTop))
 		End If
 	End Sub
 	
